@@ -91,6 +91,10 @@ Public Module ModH2402NS_Main
     '---------------------------------------------------------------------------------------
     '   全てのサブシステムで使われるグローバル変数など宣言の項目　終了
 
+    Public Const RTN_OK As Boolean = True                                                    '   '正常終了
+    Public Const RTN_NG As Boolean = False                                                   '   '異常終了
+    Public Const cnst_Camma As String = ","                                                  '   '定義行の区切り
+
     Public Const C_F終了 As Integer = 1
     Public Const C_F中止 As Integer = 3
     Public Const C_F印刷 As Integer = 5
