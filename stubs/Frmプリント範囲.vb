@@ -490,7 +490,9 @@ Namespace Frmプリント範囲
             Select Case intKey
                 Case 1, 3
                 Case Else
-                    If Not Me.Validate() Then mblnERR_On = True
+                    For i As Integer = 1 To 23
+                        If ActiveControl Is mtxtFrom(i) OrElse ActiveControl Is mtxtTo(i) Then FncCheck(i, DirectCast(ActiveControl, NnsTextBox.NnsTextBox))
+                    Next
             End Select
             Select Case intKey
                 Case 3

@@ -96,15 +96,19 @@ Namespace Frm集計明細
                 subRun()
                 Return DialogResult.OK
             End If
-            Return MyBase.ShowDialog()
+            ' Shown comes only at the first showing, so each run starts from a timer in the dialog's loop.
+            Using tmr As New Timer With {.Interval = 50}
+                AddHandler tmr.Tick,
+                    Sub()
+                        tmr.Stop()
+                        Refresh()
+                        subRun()
+                        Close()
+                    End Sub
+                tmr.Start()
+                Return MyBase.ShowDialog()
+            End Using
         End Function
-
-        Protected Overrides Sub OnShown(ByVal e As EventArgs)
-            MyBase.OnShown(e)
-            Refresh()
-            subRun()
-            Close()
-        End Sub
 
         Private Sub subRun()
             gblnCancel = False
