@@ -137,6 +137,8 @@ Partial Public Class mFrmH2402NS
                 ' The reader is closed on both paths, so the definition file is not left open
                 ' after a failed read.
                 sr1.Close()
+                ' Mono ignores Close on a disabled form, so the host is enabled first.
+                Me.Enabled = True
                 Me.Close()
             End Try
         Else

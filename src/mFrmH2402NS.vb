@@ -255,6 +255,9 @@ Partial Public Class mFrmH2402NS
         mstrCommand = Command()
 
         Call subXml_画面定義_Read()
+        ' A definition file that could not be read has closed the form, and FormClosed has released
+        ' the globals the rest of Load uses.
+        If Me.IsDisposed Then Exit Sub
 
         Call gobjSystm.subシステム_Clear_All()
 
@@ -274,6 +277,9 @@ Partial Public Class mFrmH2402NS
     Private Sub FrmH2402NS_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
 
         Dim intCnt As Integer
+
+        ' A definition file that could not be read closed the form in Load; Mono still raises Shown.
+        If Me.IsDisposed Then Exit Sub
 
         With gFrmプリント範囲
             AddHandler .Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo
@@ -417,6 +423,8 @@ Partial Public Class mFrmH2402NS
             ' session.
             Call .ShowDialog()
 
+            ' Mono ignores Close on a disabled form, so the host is enabled first.
+            Me.Enabled = True
             Call Me.Close()
 
         End With
