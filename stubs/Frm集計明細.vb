@@ -128,7 +128,7 @@ Namespace Frm集計明細
             End Try
         End Sub
 
-        ''' <summary>Sums over the dates of the where (over all dates without it); TOT and EZAI take lngTo alone.</summary>
+        ''' <summary>Sums over the dates of the where (every date up to lngTo without it); TOT and EZAI take lngTo alone.</summary>
         Private Shared Function FncSQL() As String
             Dim strSum As String = ""
             For Each strCol As String In {"URIALL_URKEI=ur_urkei", "URIALL_KOSU=ur_kosu", "URIALL_UNEBIK=ur_unebik",
@@ -156,8 +156,10 @@ Namespace Frm集計明細
 
         Private Sub subWhere(ByVal cmd As OracleCommand, ByVal i As Integer, ByVal strName As String, ByVal blnFree As Boolean, ByVal intSet() As Integer)
             With gPara基本(i)
-                cmd.AddParameter(strName & "Where", .blnWhereFlag AndAlso Not blnFree)
-                cmd.AddParameter(strName & "From", .lngFrom)
+                ' Without its where flag the date takes every day up to lngTo, the day the stock is read.
+                Dim blnDate As Boolean = (i = 1 AndAlso Not .blnWhereFlag)
+                cmd.AddParameter(strName & "Where", (.blnWhereFlag OrElse blnDate) AndAlso Not blnFree)
+                cmd.AddParameter(strName & "From", If(blnDate, 0, .lngFrom))
                 cmd.AddParameter(strName & "To", .lngTo)
                 cmd.AddParameter(strName & "Free", blnFree)
                 cmd.AddParameter(strName & "Set", If(blnFree, intSet, New Integer() {}))
