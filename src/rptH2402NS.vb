@@ -10,8 +10,8 @@ Public Class rptH2402NS
     Inherits SectionReport
 
     Private Const C_行高 As Single = 16
-    Private Const C_コード幅 As Single = 40
-    Private Const C_名称幅 As Single = 110
+    Private Const C_コード幅 As Single = 48
+    Private Const C_名称幅 As Single = 102
     Private Const C_数値左 As Single = 330
     Private Const C_数値幅 As Single = 63
 

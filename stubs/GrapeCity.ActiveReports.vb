@@ -160,6 +160,7 @@ Namespace GrapeCity.ActiveReports.Viewer.Win
                 End Using
                 Controls.Add(New PictureBox With {.Image = bmp, .Size = bmp.Size, .Margin = New Padding(8)})
             Next
+            AutoScrollPosition = Point.Empty
         End Sub
     End Class
 

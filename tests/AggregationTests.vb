@@ -91,6 +91,22 @@ Public Class AggregationTests
     End Sub
 
     <Fact>
+    Public Sub TickedStoresAloneAreAggregated()
+        Dim SJIS As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+        If Not IO.File.Exists(DefFile) Then Run(Sub()
+                                                End Sub)
+        Dim strDef As String = IO.File.ReadAllText(DefFile, SJIS)
+        Try
+            IO.File.WriteAllText(DefFile, strDef.Replace("<Xml店舗>Dummy,店舗コード*:   ,0001,", "<Xml店舗>Dummy,店舗コード*:   ,0010,"), SJIS)
+            F5(Sub() gFrmプリント範囲.gFrm店舗選択.SetItemChecked(1, True))
+        Finally
+            IO.File.WriteAllText(DefFile, strDef, SJIS)
+        End Try
+        Assert.Equal(12, gdtbPrint.Rows.Count)
+        Assert.All(gdtbPrint.Rows.Cast(Of DataRow), Sub(r) Assert.Contains(CInt(r("TENPO")), {2, 99999}))
+    End Sub
+
+    <Fact>
     Public Sub NoDataShowsMessage15()
         Dim lstSeen As List(Of String) = F5(Sub()
                                               gFrmプリント範囲.txt日付From.Text = "2000/01/01"
