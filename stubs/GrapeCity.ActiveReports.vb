@@ -95,6 +95,18 @@ Namespace GrapeCity.ActiveReports.Document.Section
         Public Width As Single, Height As Single
         Public ReadOnly Items As New List(Of PageItem)
 
+        ''' <summary>The page drawn on a white bitmap of intDpi dots an inch.</summary>
+        Public Function ToBitmap(ByVal intDpi As Integer) As Bitmap
+            Dim bmp As New Bitmap(CInt(Width * intDpi / 100), CInt(Height * intDpi / 100))
+            bmp.SetResolution(intDpi, intDpi)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.White)
+                g.PageUnit = GraphicsUnit.Display
+                Draw(g)
+            End Using
+            Return bmp
+        End Function
+
         ''' <summary>Draws the page on g, whose unit is 1/100 inch.</summary>
         Public Sub Draw(ByVal g As Graphics)
             Using fmt As New StringFormat With {.LineAlignment = StringAlignment.Center, .FormatFlags = StringFormatFlags.NoWrap}
@@ -123,8 +135,10 @@ Namespace GrapeCity.ActiveReports.Document
                 pd.DefaultPageSettings.Landscape = Pages.Count > 0 AndAlso Pages(0).Width > Pages(0).Height
                 AddHandler pd.PrintPage,
                     Sub(sender As Object, e As PrintPageEventArgs)
-                        e.Graphics.PageUnit = GraphicsUnit.Display
-                        Pages(intPage).Draw(e.Graphics)
+                        Using bmp As Bitmap = Pages(intPage).ToBitmap(200)
+                            e.Graphics.PageUnit = GraphicsUnit.Display
+                            e.Graphics.DrawImage(bmp, 0, 0, Pages(intPage).Width, Pages(intPage).Height)
+                        End Using
                         intPage += 1
                         e.HasMorePages = intPage < Pages.Count
                     End Sub
@@ -151,13 +165,7 @@ Namespace GrapeCity.ActiveReports.Viewer.Win
         Public Sub LoadDocument(ByVal doc As SectionDocument)
             Controls.Clear()
             For Each page As Page In doc.Pages
-                Dim bmp As New Bitmap(CInt(page.Width), CInt(page.Height))
-                bmp.SetResolution(100, 100)
-                Using g As Graphics = Graphics.FromImage(bmp)
-                    g.Clear(Color.White)
-                    g.PageUnit = GraphicsUnit.Display
-                    page.Draw(g)
-                End Using
+                Dim bmp As Bitmap = page.ToBitmap(100)
                 Controls.Add(New PictureBox With {.Image = bmp, .Size = bmp.Size, .Margin = New Padding(8)})
             Next
             AutoScrollPosition = Point.Empty
