@@ -8,8 +8,14 @@ if ! dpkg -s $PKGS >/dev/null 2>&1; then
     apt-get update -q
     DEBIAN_FRONTEND=noninteractive apt-get install -y -q $PKGS
 fi
-pg_ctlcluster 15 main status >/dev/null 2>&1 || pg_ctlcluster 15 main start
-for i in $(seq 30); do runuser -u postgres -- psql -qc 'SELECT 1' >/dev/null 2>&1 && break; sleep 1; done
+# A server left from an earlier run may still be shutting down: try to start until one answers.
+pg_lsclusters -h | grep -q '^15 *main' || pg_createcluster 15 main
+for i in $(seq 60); do
+    pg_isready -q && break
+    pg_ctlcluster 15 main start >/dev/null 2>&1 || true
+    sleep 1
+done
+pg_isready -q || { tail -n 20 /var/log/postgresql/postgresql-15-main.log; exit 1; }
 runuser -u postgres -- psql -qtAc "SELECT 1 FROM pg_roles WHERE rolname = 'h2402ns'" | grep -q 1 ||
     runuser -u postgres -- psql -qc "CREATE ROLE h2402ns LOGIN PASSWORD 'h2402ns'"
 runuser -u postgres -- psql -qtAc "SELECT 1 FROM pg_database WHERE datname = 'h2402ns'" | grep -q 1 ||
