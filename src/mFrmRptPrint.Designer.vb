@@ -38,8 +38,7 @@ Partial Class mFrmRptPrint
         '
         'mFrmRptPrint
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(1220, 760)
         Me.Controls.Add(Me.viewer)
         Me.Controls.Add(Me.lblMsg)

@@ -98,12 +98,15 @@ Namespace GrapeCity.ActiveReports.Document.Section
         ''' <summary>The page drawn on a white bitmap of intDpi dots an inch.</summary>
         Public Function ToBitmap(ByVal intDpi As Integer) As Bitmap
             Dim bmp As New Bitmap(CInt(Width * intDpi / 100), CInt(Height * intDpi / 100))
-            bmp.SetResolution(intDpi, intDpi)
+            ' Drawn at 100 dots an inch, one dot to the unit, then scaled up (Mono takes the unit Display as one dot).
+            bmp.SetResolution(100, 100)
             Using g As Graphics = Graphics.FromImage(bmp)
                 g.Clear(Color.White)
-                g.PageUnit = GraphicsUnit.Display
+                g.PageUnit = GraphicsUnit.Pixel
+                g.ScaleTransform(intDpi / 100.0F, intDpi / 100.0F)
                 Draw(g)
             End Using
+            bmp.SetResolution(intDpi, intDpi)
             Return bmp
         End Function
 
