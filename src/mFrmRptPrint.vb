@@ -45,7 +45,8 @@ Partial Public Class mFrmRptPrint
                 End If
             End With
         End Try
-        Me.Close()
+        ' Mono ignores Close here on a form shown with ShowDialog; the result ends the modal loop.
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
 End Class

@@ -38,7 +38,6 @@ Namespace Frm集計明細
         Public gPara基本(40) As 基本項目
         Public gPara取得(54) As 取得項目
         Public gPara明細(11) As 明細項目
-        Public gParaソート(5) As ソート項目
         Public gParaヒント(8) As ヒント項目
         Public gintDataTableNo As Integer
         Public gintBaraType As Integer
@@ -80,7 +79,6 @@ Namespace Frm集計明細
             ReDim gPara基本(40)
             ReDim gPara取得(54)
             ReDim gPara明細(11)
-            ReDim gParaソート(5)
             ReDim gParaヒント(8)
             mudtTENPO_SET = {} : mintTENPO_Free_MAX = 0 : mblnTenpoFree = False
             mudtBUMON_SET = {} : mintBUMON_Free_MAX = 0 : mblnBumonFree = False

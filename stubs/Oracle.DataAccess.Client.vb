@@ -47,10 +47,6 @@ Namespace Oracle.DataAccess.Client
         Public Function ExecuteScalar() As Object
             Return mcmdPg.ExecuteScalar()
         End Function
-
-        Public Function ExecuteNonQuery() As Integer
-            Return mcmdPg.ExecuteNonQuery()
-        End Function
     End Class
 
     Public Class OracleDataAdapter
