@@ -10,11 +10,11 @@ Partial Public Class mFrmH2402NS
     Dim mblnDBOpen As Boolean
     '定義ファイル名
     Private mstr画面定義_File As String = "\INI\H2402NS_部門別商品管理報告書.xml"
-    Private mstrXml画面定義_File As String
-    Dim Shift_JIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
+    Friend mstrXml画面定義_File As String
+    Friend Shift_JIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
     Public mXml画面定義 As XmlData = New XmlData
     'シリアライズオブジェクトを作成
-    Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
+    Friend serializer As New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
     Dim mdecRec_Cnt As Decimal = 0
     Dim mdecRec_Cnt_M As Decimal = 0
     Dim mdecRec_Cnt_T As Decimal = 0

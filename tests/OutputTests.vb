@@ -117,18 +117,25 @@ Public Class OutputTests
     End Sub
 
     <Fact>
-    Public Sub SettingsFormPutsThePrinterChosenInUse()
+    Public Sub SettingsFormPutsThePrinterChosenInUseAndInTheDefinitionForTheNextStart()
         Dim strHeader As String = ""
-        Run(Sub()
-                Modals(Sub() Key(17),
-                       Sub(f)
-                           f.Controls("cmbPrinter").Text = "PDF"
-                           DirectCast(f.Controls("btnOK"), Button).PerformClick()
-                       End Sub)
-                strHeader = gFrmプリント範囲.CntHP.lblInfo.Text
-            End Sub)
-        Assert.Equal("PDF", gstrPrinterNm)
-        Assert.EndsWith("PDF", strHeader)
+        Try
+            Run(Sub()
+                    Modals(Sub() Key(17),
+                           Sub(f)
+                               f.Controls("cmbPrinter").Text = "PDF"
+                               DirectCast(f.Controls("btnOK"), Button).PerformClick()
+                           End Sub)
+                    strHeader = gFrmプリント範囲.CntHP.lblInfo.Text
+                End Sub)
+            Assert.Equal("PDF", gstrPrinterNm)
+            Assert.EndsWith("PDF", strHeader)
+            Run(Sub() strHeader = gFrmプリント範囲.CntHP.lblInfo.Text)
+            Assert.Equal("PDF", gstrPrinterNm)
+            Assert.EndsWith("PDF", strHeader)
+        Finally
+            File.Delete(DefFile)
+        End Try
     End Sub
 
 End Class
