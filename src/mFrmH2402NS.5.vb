@@ -271,6 +271,8 @@ JUMP_DATA:
         ' Each step runs only while every earlier step returned True. After a failure the
         ' remaining steps are skipped, but the progress reset at the end still runs.
         blnFlag = True
+        ' A run that fails leaves no count from the run before it.
+        mdecRec_Cnt = 0
 
         strSort = "TENPO , SUBT , SUBD ,SUBG , CD "
 

@@ -396,7 +396,7 @@ Namespace Frmプリント範囲
             Next
         End Sub
 
-        ''' <summary>Puts every box, check and radio back to its initial value.</summary>
+        ''' <summary>Puts every box, check, radio and code list back to its initial value.</summary>
         Private Sub subInit()
             For i As Integer = 1 To 23
                 With gudt項目Data(i)
@@ -419,6 +419,11 @@ Namespace Frmプリント範囲
                     Else
                         DirectCast(mbtn(g, j), RadioButton).Checked = blnChk
                     End If
+                Next
+            Next
+            For Each lst As cntCodeList In {gFrm店舗選択, gFrm部門選択}
+                For j As Integer = 0 To lst.Items.Count - 1
+                    lst.SetItemChecked(j, False)
                 Next
             Next
             mblnERR_On = False

@@ -96,14 +96,23 @@ Public Class AggregationTests
         If Not IO.File.Exists(DefFile) Then Run(Sub()
                                                 End Sub)
         Dim strDef As String = IO.File.ReadAllText(DefFile, SJIS)
+        Dim intRows As Integer, lstAfterF3 As List(Of String) = Nothing
         Try
             IO.File.WriteAllText(DefFile, strDef.Replace("<Xml店舗>Dummy,店舗コード*:   ,0001,", "<Xml店舗>Dummy,店舗コード*:   ,0010,"), SJIS)
-            F5(Sub() gFrmプリント範囲.gFrm店舗選択.SetItemChecked(1, True))
+            Run(Sub()
+                    gFrmプリント範囲.gFrm店舗選択.SetItemChecked(1, True)
+                    Modals(Sub() Key(5))
+                    intRows = gdtbPrint.Rows.Count
+                    Assert.All(gdtbPrint.Rows.Cast(Of DataRow), Sub(r) Assert.Contains(CInt(r("TENPO")), {2, 99999}))
+                    ' F3 unticks the list again: no store is left to aggregate
+                    Key(3)
+                    lstAfterF3 = Modals(Sub() Key(5))
+                End Sub)
         Finally
             IO.File.WriteAllText(DefFile, strDef, SJIS)
         End Try
-        Assert.Equal(12, gdtbPrint.Rows.Count)
-        Assert.All(gdtbPrint.Rows.Cast(Of DataRow), Sub(r) Assert.Contains(CInt(r("TENPO")), {2, 99999}))
+        Assert.Equal(12, intRows)
+        Assert.Equal({"MessageBoxForm"}, lstAfterF3)
     End Sub
 
     <Fact>

@@ -93,6 +93,18 @@ Public Class OutputTests
     End Sub
 
     <Fact>
+    Public Sub CsvAfterAFailedAggregationWritesNothing()
+        Dim strMsg As String = Nothing
+        Dim strFile As String = Output(8, ".csv", 0, Sub()
+                                                      Modals(Sub() Key(5))
+                                                      ' the database goes away for the aggregation
+                                                      gFrm集計明細.gcnnMate = New Oracle.DataAccess.Client.OracleConnection
+                                                  End Sub, strMsg)
+        Assert.NotEqual(MsgText(27), strMsg)
+        Assert.False(File.Exists(strFile))
+    End Sub
+
+    <Fact>
     Public Sub PdfHasTheReportsPagesWithThePrintTablesFigures()
         Dim strMsg As String = Nothing
         Dim strFile As String = Output(7, ".PDF", 0, Sub() gFrmプリント範囲.txt店舗To.Text = "1", strMsg)
