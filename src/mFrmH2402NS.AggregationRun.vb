@@ -490,7 +490,7 @@ JUMP_DATA:
 
         With gFrmプリント範囲
             '集計区分
-            If .gudtラジオボックス項目Data(1).mintFlag = 1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ1).mintFlag = 1 Then
                 If .rbn1_1.Checked = True Then
                     gintRbn1_Type = 1
                 ElseIf .rbn1_2.Checked = True Then
@@ -509,7 +509,7 @@ JUMP_DATA:
                     gintRbn1_Type = 8
                 End If
             End If
-            If .gudtラジオボックス項目Data(2).mintFlag = 1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
                 If .rbn2_1.Checked = True Then
                     gintRbn2_Type = 1
                 ElseIf .rbn2_2.Checked = True Then
@@ -528,7 +528,7 @@ JUMP_DATA:
                     gintRbn2_Type = 8
                 End If
             End If
-            If .gudtラジオボックス項目Data(3).mintFlag = 1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ3).mintFlag = 1 Then
                 If .rbn3_1.Checked = True Then
                     gintRbn3_Type = 1
                 ElseIf .rbn3_2.Checked = True Then
@@ -547,7 +547,7 @@ JUMP_DATA:
                     gintRbn3_Type = 8
                 End If
             End If
-            If .gudtチェックボックス項目Data(1).mintFlag = 1 Then
+            If .gudtチェックボックス項目Data(C_チェック1).mintFlag = 1 Then
                 If .chk1_1.Checked = True Then
                     gblnChk1_Flag1 = True
                 End If
@@ -573,7 +573,7 @@ JUMP_DATA:
                     gblnChk1_Flag8 = True
                 End If
             End If
-            If .gudtチェックボックス項目Data(2).mintFlag = 1 Then
+            If .gudtチェックボックス項目Data(C_チェック2).mintFlag = 1 Then
                 If .chk2_1.Checked = True Then
                     gblnChk2_Flag1 = True
                 End If

@@ -234,131 +234,131 @@ Partial Public Class mFrmH2402NS
 
         '店舗定義の読み込み
         mArray = Split(mXml画面定義.Xml店舗, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 1)
+        Call sub各項目定義変換処理(mArray, C_店舗)
 
         '年月定義の読み込み
         mArray = Split(mXml画面定義.Xml年月, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 2)
+        Call sub各項目定義変換処理(mArray, C_年月)
 
         '日付定義の読み込み
         mArray = Split(mXml画面定義.Xml日付, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 3)
+        Call sub各項目定義変換処理(mArray, C_日付)
 
         '大分類定義の読み込み
         mArray = Split(mXml画面定義.Xml大分類, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 4)
+        Call sub各項目定義変換処理(mArray, C_大分)
 
         '分類定義の読み込み
         mArray = Split(mXml画面定義.Xml分類, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 5)
+        Call sub各項目定義変換処理(mArray, C_分類)
 
         '部門定義の読み込み
         mArray = Split(mXml画面定義.Xml部門, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 6)
+        Call sub各項目定義変換処理(mArray, C_部門)
 
         '仕入先定義の読み込み
         mArray = Split(mXml画面定義.Xml仕入先, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 7)
+        Call sub各項目定義変換処理(mArray, C_仕入先)
 
         'メーカー定義の読み込み
         mArray = Split(mXml画面定義.Xmlメーカー, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 8)
+        Call sub各項目定義変換処理(mArray, C_メーカー)
 
         '商品定義の読み込み
         mArray = Split(mXml画面定義.Xml商品, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 9)
+        Call sub各項目定義変換処理(mArray, C_商品)
 
         '得意先定義の読み込み
         mArray = Split(mXml画面定義.Xml得意先, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 10)
+        Call sub各項目定義変換処理(mArray, C_得意先)
 
         '担当者定義の読み込み
         mArray = Split(mXml画面定義.Xml担当者, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 11)
+        Call sub各項目定義変換処理(mArray, C_担当者)
 
         'クラス定義の読み込み
         mArray = Split(mXml画面定義.Xmlクラス, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 12)
+        Call sub各項目定義変換処理(mArray, C_クラス)
 
         '委託定義の読み込み
         mArray = Split(mXml画面定義.Xml委託, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 13)
+        Call sub各項目定義変換処理(mArray, C_委託)
 
         'レポート定義の読み込み
         mArray = Split(mXml画面定義.Xmlレポート, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 14)
+        Call sub各項目定義変換処理(mArray, C_レポート)
 
         'レジ定義の読み込み
         mArray = Split(mXml画面定義.Xmlレジ, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 15)
+        Call sub各項目定義変換処理(mArray, C_レジ)
 
         '品番定義の読み込み
         mArray = Split(mXml画面定義.Xml品番, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 16)
+        Call sub各項目定義変換処理(mArray, C_品番)
 
         'カラー定義の読み込み
         mArray = Split(mXml画面定義.Xmlカラー, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 17)
+        Call sub各項目定義変換処理(mArray, C_カラー)
 
         'サイズ定義の読み込み
         mArray = Split(mXml画面定義.Xmlサイズ, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 18)
+        Call sub各項目定義変換処理(mArray, C_サイズ)
 
         'シーズン定義の読み込み
         mArray = Split(mXml画面定義.Xml季節, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 19)
+        Call sub各項目定義変換処理(mArray, C_季節)
 
         '年月日定義の読み込み
         mArray = Split(mXml画面定義.Xml年月日, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 20)
+        Call sub各項目定義変換処理(mArray, C_年月日)
 
         '年月日２定義の読み込み
         mArray = Split(mXml画面定義.Xml年月日２, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 21)
+        Call sub各項目定義変換処理(mArray, C_年月日２)
 
         '年月日３定義の読み込み
         mArray = Split(mXml画面定義.Xml年月日３, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 22)
+        Call sub各項目定義変換処理(mArray, C_年月日３)
 
         '年月日４定義の読み込み
         mArray = Split(mXml画面定義.Xml年月日４, cnst_Camma)
-        Call sub各項目定義変換処理(mArray, 23)
+        Call sub各項目定義変換処理(mArray, C_年月日４)
 
         'チェック1定義の読み込み
         mArray = Split(mXml画面定義.Xmlチェック1, cnst_Camma)
-        Call subチェックボックス定義変換処理(mArray, 1)
+        Call subチェックボックス定義変換処理(mArray, C_チェック1)
 
         'チェック2定義の読み込み
         mArray = Split(mXml画面定義.Xmlチェック2, cnst_Camma)
-        Call subチェックボックス定義変換処理(mArray, 2)
+        Call subチェックボックス定義変換処理(mArray, C_チェック2)
 
         'ラジオ1定義の読み込み
         mArray = Split(mXml画面定義.Xmlラジオ1, cnst_Camma)
-        Call subラジオボックス定義変換処理(mArray, 1)
+        Call subラジオボックス定義変換処理(mArray, C_ラジオ1)
 
         'ラジオ2定義の読み込み
         mArray = Split(mXml画面定義.Xmlラジオ2, cnst_Camma)
-        Call subラジオボックス定義変換処理(mArray, 2)
+        Call subラジオボックス定義変換処理(mArray, C_ラジオ2)
 
         'ラジオ3定義の読み込み
         mArray = Split(mXml画面定義.Xmlラジオ3, cnst_Camma)
-        Call subラジオボックス定義変換処理(mArray, 3)
+        Call subラジオボックス定義変換処理(mArray, C_ラジオ3)
 
         '売上帳票定義の読み込み
         mArray = Split(mXml画面定義.Xml帳票ヘッダーA, cnst_Camma)
-        Call sub帳票ヘッダー項目定義変換処理(mArray, 1)
+        Call sub帳票ヘッダー項目定義変換処理(mArray, C_ヘッダー1)
 
         '帳票ヘッダーB項目定義の読み込み
         mArray = Split(mXml画面定義.Xml帳票ヘッダーB, cnst_Camma)
-        Call sub帳票ヘッダー項目定義変換処理(mArray, 2)
+        Call sub帳票ヘッダー項目定義変換処理(mArray, C_ヘッダー2)
 
         '帳票ヘッダーC項目定義の読み込み
         mArray = Split(mXml画面定義.Xml帳票ヘッダーC, cnst_Camma)
-        Call sub帳票ヘッダー項目定義変換処理(mArray, 3)
+        Call sub帳票ヘッダー項目定義変換処理(mArray, C_ヘッダー3)
 
         '帳票ヘッダーD項目定義の読み込み
         mArray = Split(mXml画面定義.Xml帳票ヘッダーD, cnst_Camma)
-        Call sub帳票ヘッダー項目定義変換処理(mArray, 4)
+        Call sub帳票ヘッダー項目定義変換処理(mArray, C_ヘッダー4)
 
         '　プリンタ名の取得
         gstrPrinterNm = mXml画面定義.Xmlプリンター

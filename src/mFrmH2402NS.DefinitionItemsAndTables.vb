@@ -261,7 +261,7 @@ Partial Public Class mFrmH2402NS
             ' Only item 16 keeps its initial range as strings, with just the upper bound trimmed.
             ' Every other item converts fields 13 and 14 to numbers, so a non-numeric value there
             ' throws InvalidCastException.
-            If intI = 16 Then                                                       '13.設定１　テキスト変換のある
+            If intI = C_品番 Then                                                  '13.設定１　テキスト変換のある
                 .mstrInitFrom = strData(13)
                 .mstrInitTo = Trim(strData(14))                                     '14.設定２　コード入力
             Else

@@ -22,20 +22,20 @@ Partial Public Class mFrmH2402NS
             .CntFP.cntsubFP_Disp(5)
 
             Select Case e
-                Case 17     'パラメータ
+                Case C_F設定  'パラメータ
                     Dim objFrmパラメータ As New FrmH2402NS_設定()
                     objFrmパラメータ.ShowDialog()
                     objFrmパラメータ = Nothing
 
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(1)
 
-                Case 1      'Ｆ１（戻る）
+                Case C_F終了  'Ｆ１（戻る）
                     ' The value is copied back before the panel form closes along with this one.
                     glngIni担当者 = gFrmプリント範囲.glngIni担当者
                     gFrmプリント範囲.Close()
                     Me.Close()
 
-                Case 5      'Ｆ５（表示）
+                Case C_F印刷  'Ｆ５（表示）
 
                     '実行条件チェック
                     If fnc実行条件チェック() = True Then
@@ -51,7 +51,7 @@ Partial Public Class mFrmH2402NS
                             oFrmRptPrint = Nothing
                         End If
                     End If
-                Case 6      'Ｆ６（印刷）
+                Case C_F即印刷  'Ｆ６（印刷）
 
                     '実行条件チェック
                     If fnc実行条件チェック() = True Then
@@ -66,7 +66,7 @@ Partial Public Class mFrmH2402NS
                         End If
                     End If
 
-                Case 7      'ＰＤＦファイル出力処理
+                Case C_FＰＤＦ  'ＰＤＦファイル出力処理
                     Dim intRtn As Integer
 
                     '実行条件チェック
@@ -98,7 +98,7 @@ Partial Public Class mFrmH2402NS
                         End If
 
                     End If
-                Case 8      'ＣＳＶ出力処理
+                Case C_FＣＳＶ  'ＣＳＶ出力処理
 
                     '実行条件チェック
                     If fnc実行条件チェック() = True Then
@@ -434,7 +434,7 @@ Partial Public Class mFrmH2402NS
 
         strTitle_Log = ""
         ' Entry 3 holds the code and name headings, and entries 1 and 2 hold the figure headings.
-        i = 3
+        i = C_ヘッダー3
         With gudt帳票ヘッダー項目Data(i)
 
             strTitle_Log = strTitle_Log + .mstrHeaderNm1 + ","
@@ -469,41 +469,41 @@ Partial Public Class mFrmH2402NS
 
         ' Figure headings alternate between entry 1 and entry 2 for names 1 to 12, giving 24
         ' columns. Every field ends with a comma, the last one too.
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm1 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm1 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm1 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm2 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm2 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm2 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm3 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm3 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm3 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm4 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm4 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm4 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm5 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm5 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm5 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm6 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm6 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm6 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm7 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm7 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm7 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm8 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm8 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm8 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm9 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm9 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm9 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm10 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm10 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm10 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm10 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm11 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm11 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm11 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm11 + ","
 
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(1).mstrHeaderNm12 + ","
-        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(2).mstrHeaderNm12 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm12 + ","
+        strTitle_Log = strTitle_Log + gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm12 + ","
 
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strTitle_Log) = True Then
             fncCSV_Write_Title = True

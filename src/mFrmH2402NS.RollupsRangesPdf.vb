@@ -239,12 +239,12 @@ Partial Public Class mFrmH2402NS
 
 		'_______________________________________________________________________________________________
 		' ** 店舗 **
-		If gudt項目Data(1).mintFlag <> 0 Then
+		If gudt項目Data(C_店舗).mintFlag <> 0 Then
 			' 振分・自動(固定)
 			If gintIni処理店舗 = 99999 Then
 
 				' Flags 10 and 11 take the ticked store list instead of the From/To range.
-				If gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11 Then
+				If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
 					' 振分・自動
 					Call sub店舗_範囲_To_集計()
 				ElseIf CLng(gFrmプリント範囲.txt店舗From.Text) = 0 And CLng(gFrmプリント範囲.txt店舗To.Text) >= 99999 Then
@@ -265,7 +265,7 @@ Partial Public Class mFrmH2402NS
 
 		'_______________________________________________________________________________________________
 		' ** 大分類 **
-		If gudt項目Data(4).mintFlag = 1 Then
+		If gudt項目Data(C_大分).mintFlag = 1 Then
 			' 振分・自動無し
 			If CLng(gFrmプリント範囲.txt大分類From.Text) = 0 And CLng(gFrmプリント範囲.txt大分類To.Text) >= 9999 Then
 				' "（全て）"はWhere文は作らない
@@ -273,7 +273,7 @@ Partial Public Class mFrmH2402NS
 				p.gPara基本(4).blnWhereFlag = True
 				' When the To box is not in use, the range is the single From code. For example,
 				' From 12 and To 30 with mintToTxtFlag 0 becomes 12 to 12.
-				If gudt項目Data(4).mintToTxtFlag = 1 Then
+				If gudt項目Data(C_大分).mintToTxtFlag = 1 Then
 					p.gPara基本(4).lngFrom = CLng(gFrmプリント範囲.txt大分類From.Text)
 					p.gPara基本(4).lngTo = CLng(gFrmプリント範囲.txt大分類To.Text)
 				Else
@@ -285,13 +285,13 @@ Partial Public Class mFrmH2402NS
 
 		'_______________________________________________________________________________________________
 		' ** 分類 **
-		If gudt項目Data(5).mintFlag = 1 Then
+		If gudt項目Data(C_分類).mintFlag = 1 Then
 			' 振分・自動無し
 			If CLng(gFrmプリント範囲.txt分類From.Text) = 0 And CLng(gFrmプリント範囲.txt分類To.Text) >= 9999 Then
 				' "（全て）"はWhere文は作らない
 			Else
 				p.gPara基本(5).blnWhereFlag = True
-				If gudt項目Data(5).mintToTxtFlag = 1 Then
+				If gudt項目Data(C_分類).mintToTxtFlag = 1 Then
 					p.gPara基本(5).lngFrom = CLng(gFrmプリント範囲.txt分類From.Text)
 					p.gPara基本(5).lngTo = CLng(gFrmプリント範囲.txt分類To.Text)
 				Else
@@ -303,15 +303,15 @@ Partial Public Class mFrmH2402NS
 
 		'_______________________________________________________________________________________________
 		' ** 部門 **
-		If gudt項目Data(6).mintFlag <> 0 Then
+		If gudt項目Data(C_部門).mintFlag <> 0 Then
 			' 振分・自動
-			If gudt項目Data(6).mintFlag = 10 Or gudt項目Data(6).mintFlag = 11 Then
+			If gudt項目Data(C_部門).mintFlag = 10 Or gudt項目Data(C_部門).mintFlag = 11 Then
 				Call sub部門_範囲_To_集計()
 			Else
 				If CLng(gFrmプリント範囲.txt部門From.Text) = 0 And CLng(gFrmプリント範囲.txt部門To.Text) >= 9999 Then
 				Else
 					p.gPara基本(6).blnWhereFlag = True
-					If gudt項目Data(6).mintToTxtFlag = 1 Then
+					If gudt項目Data(C_部門).mintToTxtFlag = 1 Then
 						p.gPara基本(6).lngFrom = CLng(gFrmプリント範囲.txt部門From.Text)
 						p.gPara基本(6).lngTo = CLng(gFrmプリント範囲.txt部門To.Text)
 					Else

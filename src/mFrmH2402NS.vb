@@ -338,53 +338,53 @@ Partial Public Class mFrmH2402NS
             Call .CntFP.mcntFP_Init()
             ' F1
             .CntFP.mcntFPintF_FUNC(0) = True
-            .CntFP.mcntFPintF_FUNC(1) = True
-            .CntFP.mcntFPstrL_NAME(1) = "F1"
-            .CntFP.mcntFPstrB_NAME(1) = "終了"
-            .CntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-            .CntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
+            .CntFP.mcntFPintF_FUNC(C_F終了) = True
+            .CntFP.mcntFPstrL_NAME(C_F終了) = "F1"
+            .CntFP.mcntFPstrB_NAME(C_F終了) = "終了"
+            .CntFP.mcntFPcolBColor(C_F終了) = System.Drawing.Color.LightCoral
+            .CntFP.mcntFPcolFColor(C_F終了) = System.Drawing.Color.Black
             ' F3
-            .CntFP.mcntFPintF_FUNC(3) = False
-            .CntFP.mcntFPstrL_NAME(3) = "F3"
-            .CntFP.mcntFPstrB_NAME(3) = "中止"
-            .CntFP.mcntFPcolBColor(3) = System.Drawing.Color.LightPink
-            .CntFP.mcntFPcolFColor(3) = System.Drawing.Color.Red
+            .CntFP.mcntFPintF_FUNC(C_F中止) = False
+            .CntFP.mcntFPstrL_NAME(C_F中止) = "F3"
+            .CntFP.mcntFPstrB_NAME(C_F中止) = "中止"
+            .CntFP.mcntFPcolBColor(C_F中止) = System.Drawing.Color.LightPink
+            .CntFP.mcntFPcolFColor(C_F中止) = System.Drawing.Color.Red
             ' F5
-            .CntFP.mcntFPintF_FUNC(5) = True
-            .CntFP.mcntFPstrL_NAME(5) = "F5"
-            .CntFP.mcntFPstrB_NAME(5) = "表示"
-            .CntFP.mcntFPcolBColor(5) = gcolB表示
-            .CntFP.mcntFPcolFColor(5) = gcolF表示
+            .CntFP.mcntFPintF_FUNC(C_F印刷) = True
+            .CntFP.mcntFPstrL_NAME(C_F印刷) = "F5"
+            .CntFP.mcntFPstrB_NAME(C_F印刷) = "表示"
+            .CntFP.mcntFPcolBColor(C_F印刷) = gcolB表示
+            .CntFP.mcntFPcolFColor(C_F印刷) = gcolF表示
             ' F6
-            .CntFP.mcntFPintF_FUNC(6) = True
-            .CntFP.mcntFPstrL_NAME(6) = "F6"
-            .CntFP.mcntFPstrB_NAME(6) = "即印字"
-            .CntFP.mcntFPcolBColor(6) = gcolB即印字
-            .CntFP.mcntFPcolFColor(6) = gcolF即印字
+            .CntFP.mcntFPintF_FUNC(C_F即印刷) = True
+            .CntFP.mcntFPstrL_NAME(C_F即印刷) = "F6"
+            .CntFP.mcntFPstrB_NAME(C_F即印刷) = "即印字"
+            .CntFP.mcntFPcolBColor(C_F即印刷) = gcolB即印字
+            .CntFP.mcntFPcolFColor(C_F即印刷) = gcolF即印字
             ' F7
-            .CntFP.mcntFPintF_FUNC(7) = True
-            .CntFP.mcntFPstrL_NAME(7) = "F7"
-            .CntFP.mcntFPstrB_NAME(7) = "ＰＤＦ"
-            .CntFP.mcntFPcolBColor(7) = gcolBＰＤＦ
-            .CntFP.mcntFPcolFColor(7) = gcolFＰＤＦ
+            .CntFP.mcntFPintF_FUNC(C_FＰＤＦ) = True
+            .CntFP.mcntFPstrL_NAME(C_FＰＤＦ) = "F7"
+            .CntFP.mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
+            .CntFP.mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ
+            .CntFP.mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ
             ' F8
-            .CntFP.mcntFPintF_FUNC(8) = True
-            .CntFP.mcntFPstrL_NAME(8) = "F8"
-            .CntFP.mcntFPstrB_NAME(8) = "ＣＳＶ"
-            .CntFP.mcntFPcolBColor(8) = gcolBＣＳＶ
-            .CntFP.mcntFPcolFColor(8) = gcolFＣＳＶ
+            .CntFP.mcntFPintF_FUNC(C_FＣＳＶ) = True
+            .CntFP.mcntFPstrL_NAME(C_FＣＳＶ) = "F8"
+            .CntFP.mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
+            .CntFP.mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ
+            .CntFP.mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ
             ' F1
-            .CntFP.mcntFPintF_FUNC(13) = False
-            .CntFP.mcntFPstrL_NAME(13) = "F1 "
-            .CntFP.mcntFPstrB_NAME(13) = "担当者"
-            .CntFP.mcntFPcolBColor(13) = System.Drawing.Color.LightGray
-            .CntFP.mcntFPcolFColor(13) = System.Drawing.Color.Black
+            .CntFP.mcntFPintF_FUNC(C_F担当) = False
+            .CntFP.mcntFPstrL_NAME(C_F担当) = "F1 "
+            .CntFP.mcntFPstrB_NAME(C_F担当) = "担当者"
+            .CntFP.mcntFPcolBColor(C_F担当) = System.Drawing.Color.LightGray
+            .CntFP.mcntFPcolFColor(C_F担当) = System.Drawing.Color.Black
             ' F5
-            .CntFP.mcntFPintF_FUNC(17) = False
-            .CntFP.mcntFPstrL_NAME(17) = "F5 "
-            .CntFP.mcntFPstrB_NAME(17) = "設定"
-            .CntFP.mcntFPcolBColor(17) = System.Drawing.Color.LightGray
-            .CntFP.mcntFPcolFColor(17) = System.Drawing.Color.Black
+            .CntFP.mcntFPintF_FUNC(C_F設定) = False
+            .CntFP.mcntFPstrL_NAME(C_F設定) = "F5 "
+            .CntFP.mcntFPstrB_NAME(C_F設定) = "設定"
+            .CntFP.mcntFPcolBColor(C_F設定) = System.Drawing.Color.LightGray
+            .CntFP.mcntFPcolFColor(C_F設定) = System.Drawing.Color.Black
             ' Only slots 1 to 24 are copied, so slot 0 never reaches Fkey.
             For intCnt = 1 To 24
                 .Fkey(intCnt) = .CntFP.mcntFPintF_FUNC(intCnt)
@@ -399,19 +399,19 @@ Partial Public Class mFrmH2402NS
             .CntHP.mcntHP_NAME(8) = Microsoft.VisualBasic.Format(glngIni担当者, "00000")
             .CntHP.mcntHP_Disp()
             '---------------------global共通の分----------------start
-            .Fkey(1) = True
-            .Fkey(3) = True
-            .Fkey(5) = True
-            .Fkey(6) = True
-            .Fkey(7) = True
-            .Fkey(8) = True
-            .Fkey(13) = True
-            .Fkey(17) = True
+            .Fkey(C_F終了) = True
+            .Fkey(C_F中止) = True
+            .Fkey(C_F印刷) = True
+            .Fkey(C_F即印刷) = True
+            .Fkey(C_FＰＤＦ) = True
+            .Fkey(C_FＣＳＶ) = True
+            .Fkey(C_F担当) = True
+            .Fkey(C_F設定) = True
             .subFkey_Function()
             ' For any 処理店舗 other than 99999, the second checkbox item is forced off before the
             ' dialog appears.
             If gintIni処理店舗 <> 99999 Then
-                .gudtチェックボックス項目Data(1).mblnchkNm2_Chk = False
+                .gudtチェックボックス項目Data(C_チェック1).mblnchkNm2_Chk = False
             End If
 
             .PblnRbn2_Date_Syori = False
@@ -484,7 +484,7 @@ Partial Public Class mFrmH2402NS
 
                 '//964  2021/01/28 INSERT------------------------------------------------------------------------------▼
                 If gintIni処理店舗 = 99999 Then
-                    If .gudt項目Data(1).mintFlag = 1 Then
+                    If .gudt項目Data(C_店舗).mintFlag = 1 Then
                         .txt店舗From.Focus()
                     Else
                         .txt店舗From.Focus()
