@@ -48,7 +48,7 @@ Public Module ModH2402NS_Main
     Public gintIni端末 As Integer                                                            '   'デフォルトの端末番号 
     Public gstrIni端末名称 As String                                                 '   'デフォルトの端末名称
     Public glngIni担当者 As Long                                                              '   'デフォルトの担当者コード
-    Public gintInt複数起動 As Integer                                                    '   '複数起動するかのエラー表示区分
+    Public gintIni複数起動 As Integer                                                    '   '複数起動するかのエラー表示区分
 
     Public gstrIniオラクル As String                                                         '   'オラクル接続先
 

@@ -261,7 +261,6 @@ JUMP_DATA:
     '   備 考：
     '***********************************************************************************
     Private Sub subプリント実行処理()
-        Dim strMsg As String
         Dim strSort As String
         Dim udtdtvData As DataView
         Dim udtQRow As DataRowView

@@ -67,7 +67,6 @@ Partial Public Class mFrmH2402NS
                     End If
 
                 Case C_FＰＤＦ  'ＰＤＦファイル出力処理
-                    Dim intRtn As Integer
 
                     '実行条件チェック
                     If fnc実行条件チェック() = True Then
@@ -80,9 +79,8 @@ Partial Public Class mFrmH2402NS
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
 
-                            intRtn = subPDFFile_Out
                             ' The report form opens only when PDF output returns 0.
-                            If intRtn = 0 Then
+                            If fncPDFFile_Out() = 0 Then
                                 gintPrintType = 3
 
                                 Dim oFrmRptPrint As mFrmRptPrint
@@ -122,7 +120,6 @@ Partial Public Class mFrmH2402NS
     '****************************************************************
 
     Private Function fnc実行条件チェック() As Boolean
-        Dim intRtn As Integer
 
         ' The result starts as True. Each failed check shows message 17 and returns False at once,
         ' so the first failure wins.
@@ -169,7 +166,6 @@ Partial Public Class mFrmH2402NS
         Dim intCD As Integer
 
         Dim i As Integer
-        Dim k As Integer
 
         '部門計    
 
@@ -324,7 +320,6 @@ Partial Public Class mFrmH2402NS
     'CSV ファイル書込処理
 
     Private Sub subＣＳＶ書出処理()
-        Dim strCSV_WRITE_FILE As String
         Dim intcsvrtn As Integer
 
         With gobjCommDB
@@ -349,7 +344,6 @@ Partial Public Class mFrmH2402NS
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
 
         Call gobjCommDB.pfcCSV_Write_Main()
-        strCSV_WRITE_FILE = gobjCommDB.mstrCSV_Write_File_Name
         intcsvrtn = gobjCommDB.mintCSV_Write_Status
 
         ' Status 0 goes on to write. Statuses 1, 2 and any other value each show their own message
@@ -397,7 +391,6 @@ Partial Public Class mFrmH2402NS
     End Sub
 
     Private Function fncCSV_Write_Head() As Boolean
-        Dim i As Integer
         Dim strHead As String
 
         ' With title "Stock List" and gstrPGMID "X1", this gives "StockList(X1)" followed by CR
@@ -428,7 +421,6 @@ Partial Public Class mFrmH2402NS
     Private Function fncCSV_Write_Title() As Boolean
         Dim i As Integer
         Dim strTitle_Log As String
-        Dim j As Integer
 
         fncCSV_Write_Title = True
 

@@ -54,7 +54,7 @@ Partial Public Class mFrmH2402NS
 #End Region
 
 	''' <summary>
-	''' Adds the current gItemData amounts to the group, dummy and total tables. Each table is keyed
+	''' Adds the current gItemData amounts to the group, major category and store tables. Each table is keyed
 	''' by (store, code). A key with no row is skipped silently, so those amounts are dropped.
 	''' </summary>
 	Private Sub subgdtbMain_Data_Set_BDT()
@@ -109,7 +109,7 @@ Partial Public Class mFrmH2402NS
 	Private Sub subBumon_To_ALLBumon()
 
 		Dim ii As Integer
-		Dim intBumon As Integer
+		Dim intTenpo As Integer
 		Dim dc(1) As Object
 		Dim dtR As DataRow
 
@@ -118,8 +118,8 @@ Partial Public Class mFrmH2402NS
 
 		For ii = 0 To gdtbMainB.Rows.Count - 1
 			With gdtbMainB.Rows(ii)
-				intBumon = .Item("TENPO")
-				If intBumon = 99999 Then
+				intTenpo = .Item("TENPO")
+				If intTenpo = 99999 Then
 					' LINE
 					.Item("SZAIKO_DKEI") = 0
 					.Item("EZAIKO_DKEI") = 0
@@ -133,9 +133,9 @@ Partial Public Class mFrmH2402NS
 		' 全部門計算
 		For ii = 0 To gdtbMainB.Rows.Count - 1
 			With gdtbMainB.Rows(ii)
-				intBumon = .Item("TENPO")
+				intTenpo = .Item("TENPO")
 				' Skips the 99999 rows so a total is never added into itself.
-				If intBumon <> 99999 Then
+				If intTenpo <> 99999 Then
 					' DATA
 					gItemData.intBumon = .Item("CD")
 					gItemData.decSzaiko_D = .Item("SZAIKO_DKEI")
@@ -491,7 +491,7 @@ Partial Public Class mFrmH2402NS
 	''' Returns the write status so the caller can act on it. Statuses 0, 1 and 2 show messages 29,
 	''' 21 and 22; any other status shows message 20.
 	''' </summary>
-	Private Function subPDFFile_Out() As Integer
+	Private Function fncPDFFile_Out() As Integer
 		' ** PDFファイル出力
 		With gobjCommDB
 			.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") + "ＰＤＦ書出し"
@@ -503,8 +503,6 @@ Partial Public Class mFrmH2402NS
 			.mstrCSV_Write_Filter_Chk = ".PDF"
 			' *** CSVファイル書き出し処理　***
 			.pfcCSV_Write_Main()
-
-			Dim Prc_ExportFileName As String = .mstrCSV_Write_File_Name
 
 			' PDF書き出しされたか確認するステータスを取得
 			Dim Prc_ExportFilestate As Integer = .mintCSV_Write_Status

@@ -186,7 +186,7 @@ Partial Public Class mFrmH2402NS
         '担当者
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
         '複数起動
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         'csv読む順 READ
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH

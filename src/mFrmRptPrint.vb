@@ -5,7 +5,7 @@ Imports GrapeCity.ActiveReports.Export.Pdf
 ''' <summary>
 ''' Runs the report on gdtbPrint and, as gintPrintType says, 1 shows it until the user closes
 ''' this form, 2 prints it on the report's printer and closes, 3 writes it as PDF to the file
-''' chosen by subPDFFile_Out (gobjCommDB.mstrCSV_Write_File_Name) and closes.
+''' chosen by fncPDFFile_Out (gobjCommDB.mstrCSV_Write_File_Name) and closes.
 ''' </summary>
 Partial Public Class mFrmRptPrint
     Inherits System.Windows.Forms.Form
