@@ -434,8 +434,6 @@ Partial Public Class mFrmH2402NS
     Private Sub subCommand_処理()
 
         With ModH2402NS_Main.gFrmプリント範囲.gudtラジオボックス項目Data
-            Dim i As Integer
-            i = 2
         End With
 
     End Sub
@@ -443,10 +441,6 @@ Partial Public Class mFrmH2402NS
 #End Region
 
     Private Sub gFrmプリント範囲_ShownGo()
-        Dim frm As Frmプリント範囲.mFrmプリント範囲
-        frm = gFrmプリント範囲
-
-        frm = Nothing
     End Sub
 
     ''' <summary>
